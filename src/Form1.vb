@@ -120,167 +120,167 @@ Public Class Form1
     ''' </summary>
     Sub ObtenerNombreBD()
         If (File.Exists(Application.StartupPath & "\BDCliente01.mdb")) Then
-            NombreBaseDatos = "Cliente01"
+            NombreBaseDatos = "BDCliente01"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente02.mdb")) Then
-            NombreBaseDatos = "Cliente02"
+            NombreBaseDatos = "BDCliente02"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente03.mdb")) Then
-            NombreBaseDatos = "Cliente03"
+            NombreBaseDatos = "BDCliente03"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente04.mdb")) Then
-            NombreBaseDatos = "Cliente04"
+            NombreBaseDatos = "BDCliente04"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente05.mdb")) Then
-            NombreBaseDatos = "Cliente05"
+            NombreBaseDatos = "BDCliente05"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente06.mdb")) Then
-            NombreBaseDatos = "Cliente06"
+            NombreBaseDatos = "BDCliente06"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente07.mdb")) Then
-            NombreBaseDatos = "Cliente07"
+            NombreBaseDatos = "BDCliente07"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente08.mdb")) Then
-            NombreBaseDatos = "Cliente08"
+            NombreBaseDatos = "BDCliente08"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente09.mdb")) Then
-            NombreBaseDatos = "Cliente09"
+            NombreBaseDatos = "BDCliente09"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente10.mdb")) Then
-            NombreBaseDatos = "Cliente10"
+            NombreBaseDatos = "BDCliente10"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente11.mdb")) Then
-            NombreBaseDatos = "Cliente11"
+            NombreBaseDatos = "BDCliente11"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente12.mdb")) Then
-            NombreBaseDatos = "Cliente12"
+            NombreBaseDatos = "BDCliente12"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente13.mdb")) Then
-            NombreBaseDatos = "Cliente13"
+            NombreBaseDatos = "BDCliente13"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente14.mdb")) Then
-            NombreBaseDatos = "Cliente14"
+            NombreBaseDatos = "BDCliente14"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente15.mdb")) Then
-            NombreBaseDatos = "Cliente15"
+            NombreBaseDatos = "BDCliente15"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente16.mdb")) Then
-            NombreBaseDatos = "Cliente16"
+            NombreBaseDatos = "BDCliente16"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente17.mdb")) Then
-            NombreBaseDatos = "Cliente17"
+            NombreBaseDatos = "BDCliente17"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente18.mdb")) Then
-            NombreBaseDatos = "Cliente18"
+            NombreBaseDatos = "BDCliente18"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente19.mdb")) Then
-            NombreBaseDatos = "Cliente19"
+            NombreBaseDatos = "BDCliente19"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente20.mdb")) Then
-            NombreBaseDatos = "Cliente20"
+            NombreBaseDatos = "BDCliente20"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente21.mdb")) Then
-            NombreBaseDatos = "Cliente21"
+            NombreBaseDatos = "BDCliente21"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente22.mdb")) Then
-            NombreBaseDatos = "Cliente22"
+            NombreBaseDatos = "BDCliente22"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente23.mdb")) Then
-            NombreBaseDatos = "Cliente23"
+            NombreBaseDatos = "BDCliente23"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente24.mdb")) Then
-            NombreBaseDatos = "Cliente24"
+            NombreBaseDatos = "BDCliente24"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente25.mdb")) Then
-            NombreBaseDatos = "Cliente25"
+            NombreBaseDatos = "BDCliente25"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente26.mdb")) Then
-            NombreBaseDatos = "Cliente26"
+            NombreBaseDatos = "BDCliente26"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente27.mdb")) Then
-            NombreBaseDatos = "Cliente27"
+            NombreBaseDatos = "BDCliente27"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente28.mdb")) Then
-            NombreBaseDatos = "Cliente28"
+            NombreBaseDatos = "BDCliente28"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente29.mdb")) Then
-            NombreBaseDatos = "Cliente29"
+            NombreBaseDatos = "BDCliente29"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente30.mdb")) Then
-            NombreBaseDatos = "Cliente30"
+            NombreBaseDatos = "BDCliente30"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente31.mdb")) Then
-            NombreBaseDatos = "Cliente31"
+            NombreBaseDatos = "BDCliente31"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente32.mdb")) Then
-            NombreBaseDatos = "Cliente32"
+            NombreBaseDatos = "BDCliente32"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente33.mdb")) Then
-            NombreBaseDatos = "Cliente33"
+            NombreBaseDatos = "BDCliente33"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente34.mdb")) Then
-            NombreBaseDatos = "Cliente34"
+            NombreBaseDatos = "BDCliente34"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente35.mdb")) Then
-            NombreBaseDatos = "Cliente35"
+            NombreBaseDatos = "BDCliente35"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente36.mdb")) Then
-            NombreBaseDatos = "Cliente36"
+            NombreBaseDatos = "BDCliente36"
             PwdCorrecta = "<DB_PASSWORD_1>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente37.mdb")) Then
-            NombreBaseDatos = "Cliente37"
+            NombreBaseDatos = "BDCliente37"
             PwdCorrecta = "<DB_PASSWORD_2>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente38.mdb")) Then
-            NombreBaseDatos = "Cliente38"
+            NombreBaseDatos = "BDCliente38"
             PwdCorrecta = "<DB_PASSWORD_2>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente39.mdb")) Then
-            NombreBaseDatos = "Cliente39"
+            NombreBaseDatos = "BDCliente39"
             PwdCorrecta = "<DB_PASSWORD_2>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente40.mdb")) Then
-            NombreBaseDatos = "Cliente40"
+            NombreBaseDatos = "BDCliente40"
             PwdCorrecta = "<DB_PASSWORD_2>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente41.mdb")) Then
-            NombreBaseDatos = "Cliente41"
+            NombreBaseDatos = "BDCliente41"
             PwdCorrecta = "<DB_PASSWORD_2>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente42.mdb")) Then
-            NombreBaseDatos = "Cliente42"
+            NombreBaseDatos = "BDCliente42"
             PwdCorrecta = "<DB_PASSWORD_2>"
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente43.mdb")) Then
-            NombreBaseDatos = "Cliente43"
+            NombreBaseDatos = "BDCliente43"
             PwdCorrecta = "<DB_PASSWORD_3>"
             ' The designer has already created the buttons by the time Load runs, so setting
             ' Visible from here works.
             MostrarBotonesIntegridadventas()
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente44.mdb")) Then
-            NombreBaseDatos = "Cliente44"
+            NombreBaseDatos = "BDCliente44"
             PwdCorrecta = "<DB_PASSWORD_3>"
             MostrarBotonesIntegridadventas()
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente45.mdb")) Then
-            NombreBaseDatos = "Cliente45"
+            NombreBaseDatos = "BDCliente45"
             PwdCorrecta = "<DB_PASSWORD_3>"
             MostrarBotonesIntegridadventas()
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente46.mdb")) Then
-            NombreBaseDatos = "Cliente46"
+            NombreBaseDatos = "BDCliente46"
             PwdCorrecta = "<DB_PASSWORD_3>"
             MostrarBotonesIntegridadventas()
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente47.mdb")) Then
-            NombreBaseDatos = "Cliente47"
+            NombreBaseDatos = "BDCliente47"
             PwdCorrecta = "<DB_PASSWORD_3>"
             MostrarBotonesIntegridadventas()
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente48.mdb")) Then
-            NombreBaseDatos = "Cliente48"
+            NombreBaseDatos = "BDCliente48"
             PwdCorrecta = "<DB_PASSWORD_3>"
             MostrarBotonesIntegridadventas()
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente49.mdb")) Then
-            NombreBaseDatos = "Cliente49"
+            NombreBaseDatos = "BDCliente49"
             PwdCorrecta = "<DB_PASSWORD_3>"
             MostrarBotonesIntegridadventas()
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente50.mdb")) Then
-            NombreBaseDatos = "Cliente50"
+            NombreBaseDatos = "BDCliente50"
             PwdCorrecta = "<DB_PASSWORD_3>"
             MostrarBotonesIntegridadventas()
         ElseIf (File.Exists(Application.StartupPath & "\BDCliente51.mdb")) Then
-            NombreBaseDatos = "Cliente51"
+            NombreBaseDatos = "BDCliente51"
             PwdCorrecta = "<DB_PASSWORD_3>"
             MostrarBotonesIntegridadventas()
         End If
@@ -314,8 +314,8 @@ Public Class Form1
                 Raltaza.BasesDeDatos.CompactarAccess(Origen, PwdCorrecta, Destino, PwdCorrecta, Raltaza.BasesDeDatos.FormatoAccess.Access2007, True)
                 Me.pgbEliminando.Value = 50
 
-                ' The backup name uses an unpadded day and month. For example, Cliente05 on day 7
-                ' of month 3 becomes Cliente05Copia7Copia3Copia followed by the year and ".mdb".
+                ' The backup name uses an unpadded day and month. For example, BDCliente05 on day 7
+                ' of month 3 becomes BDCliente05Copia7Copia3Copia followed by the year and ".mdb".
                 ' An existing backup with that name is deleted first because RenameFile fails when
                 ' the target name already exists.
                 If File.Exists(Application.StartupPath & "\" & NombreBaseDatos & "Copia" & Date.Now.Day & "Copia" & Date.Now.Month & "Copia" & Date.Now.Year & ".mdb") = True Then
@@ -689,8 +689,8 @@ Public Class Form1
                 Dim _reader As OleDb.OleDbDataReader
                 ' The column order here fixes the indices read below: 0 NumFacturacion, 1
                 ' TotalIva, 2 TotalBase, 3 TotalImpacum, 4 FechaFacturacion.
-                Dim sql As String = "select Facturacion.NumFacturacion,Facturacion.TotalIva,Facturacion.TotalBase, Facturacion.TotalImpacum, FechaFacturacion from Facturacion where ((FechaFacturacion>=#" & _desde.ToString("dd/MM/yyyy") & "# and FechaFacturacion<=#" & _hasta.ToString("dd/MM/yyyy") & "#)"
-                sql += " and facturacion.numfacturacion>=0) group by Facturacion.NumFacturacion,Facturacion.TotalIva,Facturacion.TotalImpacum,Facturacion.TotalBase, Facturacion.FechaFacturacion;"
+                Dim sql As String = "select Facturacion.NumFacturacion,Facturacion.TotalIva,Facturacion.TotalBase, Facturacion.TotalImpacum, FechaFacturacion, Facturacion.IncluidoIVA from Facturacion where ((FechaFacturacion>=#" & _desde.ToString("dd/MM/yyyy") & "# and FechaFacturacion<=#" & _hasta.ToString("dd/MM/yyyy") & "#)"
+                sql += " and facturacion.numfacturacion>=0) group by Facturacion.NumFacturacion,Facturacion.TotalIva,Facturacion.TotalImpacum,Facturacion.TotalBase, Facturacion.FechaFacturacion, Facturacion.IncluidoIVA"
                 sql += " order by Facturacion.fechafacturacion"
 
                 sqlupdate = New OleDb.OleDbCommand(sql, _conexion)
@@ -701,7 +701,7 @@ Public Class Form1
                     Dim totiva As Double = IIf(IsDBNull(_reader(1)), 0, _reader(1))
                     Dim totbase As Double = IIf(IsDBNull(_reader(2)), 0, _reader(2))
                     Dim TotAcumul As Double = IIf(IsDBNull(_reader(3)), 0, _reader(3))
-                    Dim TotImpac As Double = IIf(IsDBNull(_reader(4)), 0, _reader(4))
+                    Dim TotImpac As Double = IIf(IsDBNull(_reader(3)), 0, _reader(3))
 
                     ' Replaces the TotalIva just read with the sum of recomputed line taxes.
                     ' IncluidoIVA tells whether line bases already include tax.
@@ -991,7 +991,7 @@ Public Class Form1
                 _reader = sqlupdate.ExecuteReader()
                 While _reader.Read()
                     Dim idasiento As Long = _reader("NumMovimiento")
-                    Dim Numabono As Long = _reader(0)
+                    Dim Numabono As Long = _reader(1)
 
                     'Borramos las lineas que tiene el movimiento el NumAbono del TPV mario, y el movimineto NumAbono del TPV digital
                     'Borramos las lineas que tiene el movimiento el Numabono
