@@ -425,8 +425,8 @@ Public Class Form1
                         End If
                         Me.pgbEliminando.Value = 75
                         'Comprobamos la fecha
-                        Dim DateFormat As String = "dd/MM/yyyy"
-                        ' The cutoff is today minus 60 days, formatted day-first inside a Jet #
+                        Dim DateFormat As String = "MM/dd/yyyy"
+                        ' The cutoff is today minus 60 days, formatted month-first, as Jet reads a #
                         ' literal. The comparison is strict, so rows dated exactly on the cutoff
                         ' day stay.
                         sqlupdate = New OleDb.OleDbCommand("DELETE FROM Facturacion " & "WHERE Facturacion.FechaFacturacion<#" & Format(Date.Now.AddDays(-60), DateFormat) & "#", _conexion)
@@ -689,7 +689,7 @@ Public Class Form1
                 Dim _reader As OleDb.OleDbDataReader
                 ' The column order here fixes the indices read below: 0 NumFacturacion, 1
                 ' TotalIva, 2 TotalBase, 3 TotalImpacum, 4 FechaFacturacion.
-                Dim sql As String = "select Facturacion.NumFacturacion,Facturacion.TotalIva,Facturacion.TotalBase, Facturacion.TotalImpacum, FechaFacturacion, Facturacion.IncluidoIVA from Facturacion where ((FechaFacturacion>=#" & _desde.ToString("dd/MM/yyyy") & "# and FechaFacturacion<=#" & _hasta.ToString("dd/MM/yyyy") & "#)"
+                Dim sql As String = "select Facturacion.NumFacturacion,Facturacion.TotalIva,Facturacion.TotalBase, Facturacion.TotalImpacum, FechaFacturacion, Facturacion.IncluidoIVA from Facturacion where ((FechaFacturacion>=#" & _desde.ToString("MM/dd/yyyy") & "# and FechaFacturacion<=#" & _hasta.ToString("MM/dd/yyyy") & "#)"
                 sql += " and facturacion.numfacturacion>=0) group by Facturacion.NumFacturacion,Facturacion.TotalIva,Facturacion.TotalImpacum,Facturacion.TotalBase, Facturacion.FechaFacturacion, Facturacion.IncluidoIVA"
                 sql += " order by Facturacion.fechafacturacion"
 
