@@ -46,7 +46,7 @@ Public Class ReglasTests
         CrearBase("BDCliente01.mdb")
         Ejecutar("BDCliente01.mdb", "UPDATE Facturacion SET FechaFacturacion=CASE NumFacturacion WHEN 1 THEN '2026-03-13' WHEN 2 THEN '2026-03-20' ELSE '2026-03-25' END")
         Formulario.ObtenerNombreBD()
-        Formulario.ComprbarIntegridad(Date.Parse(desde), Date.Parse(hasta))
+        Assert.Empty(Responder(Sub() Formulario.ComprbarIntegridad(Date.Parse(desde), Date.Parse(hasta)), "OK"))
         Assert.Equal(totalesIva, Consultar("BDCliente01.mdb", "SELECT TotalIva FROM Facturacion"))
         Assert.Equal(etiqueta, Formulario.Label3.Text)
     End Sub
@@ -69,7 +69,7 @@ Public Class ReglasTests
         CrearBase("BDCliente01.mdb")
         Ejecutar("BDCliente01.mdb", "UPDATE abonos SET Descripcion='Salida' WHERE numabono=1")
         Formulario.ObtenerNombreBD()
-        Formulario.ComprobarAbonos()
+        Assert.Empty(Responder(AddressOf Formulario.ComprobarAbonos, "OK"))
         Assert.Equal("N,S,S", Consultar("BDCliente01.mdb", "SELECT Borrado FROM abonos"))
     End Sub
 
