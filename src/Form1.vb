@@ -79,8 +79,8 @@ Public Class Form1
         Dim Ruta As String
         Ruta = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & Application.StartupPath & "\" & NombreBaseDatos & ".mdb;Persist Security Info=False;Jet OLEDB:Database Password=" & PwdCorrecta & ""
         Dim sqlupdate = New OleDb.OleDbCommand
+        Dim _conexion As New OleDb.OleDbConnection(Ruta)
         Try
-            Dim _conexion As New OleDb.OleDbConnection(Ruta)
             _conexion.Open()
             If _conexion.State = ConnectionState.Open Then
 
@@ -104,7 +104,7 @@ Public Class Form1
 
 
         Catch Excepcion As Exception
-
+            _conexion.Close()
         End Try
 
 
@@ -681,8 +681,8 @@ Public Class Form1
         Dim Ruta As String
         Ruta = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & Application.StartupPath & "\" & NombreBaseDatos & ".mdb;Persist Security Info=False;Jet OLEDB:Database Password=" & PwdCorrecta & ""
         Dim sqlupdate = New OleDb.OleDbCommand
+        Dim _conexion As New OleDb.OleDbConnection(Ruta)
         Try
-            Dim _conexion As New OleDb.OleDbConnection(Ruta)
             _conexion.Open()
             If _conexion.State = ConnectionState.Open Then
                 Me.pgbEliminando.Value = 0
@@ -751,6 +751,7 @@ Public Class Form1
             _conexion.Close()
             _conexion.Dispose()
         Catch ex As Exception
+            _conexion.Close()
             MsgBox(ex.Message)
         End Try
 
@@ -767,8 +768,8 @@ Public Class Form1
     ''' Recomputes the tax of every line of invoice numventa on its own connection, writes each
     ''' result to Lineas.ImpuestoLinea and returns their sum. RGrecargoequiv and dtoLinea are fixed
     ''' at 0, so base_i, base_r, importe and importeDto all come out as 0, and only baselinea,
-    ''' ivalinea and dtolinea affect the result. Errors are swallowed, and the sum of the lines
-    ''' processed so far is returned, or 0 if the connection fails.
+    ''' ivalinea and dtolinea affect the result. An error closes the connection and is passed on
+    ''' to the caller, so no partial sum is returned.
     ''' </summary>
     Function RecalcularImpuestosDetalles(numventa As Long, impuestoIncluido As Boolean) As Double
         Dim Total As Double = 0
@@ -785,8 +786,8 @@ Public Class Form1
         Dim Ruta As String
         Ruta = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & Application.StartupPath & "\" & NombreBaseDatos & ".mdb;Persist Security Info=False;Jet OLEDB:Database Password=" & PwdCorrecta & ""
         Dim sqlupdate = New OleDb.OleDbCommand
+        Dim _conexion As New OleDb.OleDbConnection(Ruta)
         Try
-            Dim _conexion As New OleDb.OleDbConnection(Ruta)
             _conexion.Open()
             If _conexion.State = ConnectionState.Open Then
                 Me.pgbEliminando.Value = 0
@@ -797,8 +798,8 @@ Public Class Form1
                 While _reader.Read()
                     Dim Numfactura As Integer = IIf(IsDBNull(_reader("Numfactura")), 0, _reader("Numfactura"))
                     Dim Idlinea As Integer = IIf(IsDBNull(_reader("idlineas")), 0, _reader("idlineas"))
-                    ' There is no DBNull check here. A null baselinea throws, and the empty Catch
-                    ' leaves Total with the earlier lines only.
+                    ' There is no DBNull check here. A null baselinea throws, and the Catch passes
+                    ' the error on, so the caller stops instead of writing a partial Total.
                     base = _reader("baselinea")
                     Dim RGrecargoequiv As Integer = 0
 
@@ -858,7 +859,8 @@ Public Class Form1
             _conexion.Close()
             _conexion.Dispose()
         Catch ex As Exception
-
+            _conexion.Close()
+            Throw
         End Try
 
         Return Total

@@ -51,6 +51,15 @@ Public Class ReglasTests
         Assert.Equal(etiqueta, Formulario.Label3.Text)
     End Sub
 
+    <Fact>
+    Public Sub RepararImpuestosConUnaBaseVaciaAvisaYNoEscribeUnTotalParcial()
+        CrearBase("BDCliente01.mdb")
+        Ejecutar("BDCliente01.mdb", "INSERT INTO lineas VALUES (2, 2, NULL, 21, 0, 0, 0, 2)")
+        Formulario.ObtenerNombreBD()
+        Assert.Single(Responder(Sub() Formulario.ComprbarIntegridad(Date.Today.AddDays(-10), Date.Today), "OK"))
+        Assert.Equal("18.9,0,0", Consultar("BDCliente01.mdb", "SELECT TotalIva FROM Facturacion"))
+    End Sub
+
     <Theory>
     <InlineData("UPDATE RaltazaConfigAmpliacion SET NombreCertificado='Cert'", "1,2")>
     <InlineData("UPDATE RaltazaConfigAmpliacion SET NombreCertificado='Cert'; INSERT INTO RaltazaConfigTicketBAI VALUES (NULL, NULL)", "")>
