@@ -582,8 +582,7 @@ Public Class Form1
                         If value IsNot Nothing Then
                             ' CType from Object converts a DWORD value straight to Integer. A
                             ' string value that is not numeric throws and also yields -1.
-                            Dim _competencia As Integer = CType(value, Integer)
-                            valorEscala = _competencia
+                            valorEscala = CType(value, Integer)
                         End If
                     End If
                 End Using
