@@ -887,9 +887,9 @@ Public Class Form1
     ''' Cuts toward zero rather than rounding: 2.3459 becomes 2.345 and -2.3459 becomes -2.345.
     ''' </summary>
     Function TruncarATresDecimales(numero As Double) As Double
-        Dim NumeroTodeciminal As Double = numero * 1000
-        NumeroTodeciminal = Math.Truncate(NumeroTodeciminal)
-        Return NumeroTodeciminal / 1000
+        Dim NumeroEnMilesimas As Double = numero * 1000
+        NumeroEnMilesimas = Math.Truncate(NumeroEnMilesimas)
+        Return NumeroEnMilesimas / 1000
     End Function
 
     ''' <summary>
