@@ -644,7 +644,7 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Requires a Yes to the warning and OK in frmFechas. The dialog's CarFecha1 and CarFecha2
+    ''' Requires a Yes to the warning and OK in frmFechas. The dialog's FechaDesde and FechaHasta
     ''' become the start and end dates.
     ''' </summary>
     Private Sub cmdIntegridad_Click(sender As System.Object, e As System.EventArgs) Handles cmdNumIntegridad.Click, cmdIntegridad.Click
@@ -658,7 +658,7 @@ Public Class Form1
 
 
             If dialogoFechas.ShowDialog = Windows.Forms.DialogResult.OK Then
-                ComprbarIntegridad(dialogoFechas.CarFecha1, dialogoFechas.CarFecha2)
+                ComprbarIntegridad(dialogoFechas.FechaDesde, dialogoFechas.FechaHasta)
             End If
 
         End If

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Asks for the date range of the tax repair. CarFecha1 and CarFecha2 give the chosen days once
+''' Asks for the date range of the tax repair. FechaDesde and FechaHasta give the chosen days once
 ''' the dialog returns OK.
 ''' </summary>
 Public Class frmFechas
@@ -35,7 +35,7 @@ Public Class frmFechas
     ''' <summary>
     ''' First day of the range.
     ''' </summary>
-    Public ReadOnly Property CarFecha1 As Date
+    Public ReadOnly Property FechaDesde As Date
         Get
             Return dtpDesde.Value.Date
         End Get
@@ -44,7 +44,7 @@ Public Class frmFechas
     ''' <summary>
     ''' Last day of the range.
     ''' </summary>
-    Public ReadOnly Property CarFecha2 As Date
+    Public ReadOnly Property FechaHasta As Date
         Get
             Return dtpHasta.Value.Date
         End Get
